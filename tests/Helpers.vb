@@ -21,8 +21,12 @@ Module Helpers
         Return Encoding.UTF8.GetBytes("obsah " & name)
     End Function
 
+    Function NewDir() As String
+        Return Directory.CreateDirectory(Path.Combine(TestDir, Guid.NewGuid.ToString)).FullName
+    End Function
+
     Function WriteFile(ByVal name As String, ByVal text As String) As String
-        Dim file As String = Path.Combine(Directory.CreateDirectory(Path.Combine(TestDir, Guid.NewGuid.ToString)).FullName, name)
+        Dim file As String = Path.Combine(NewDir(), name)
         IO.File.WriteAllText(file, text)
         Return file
     End Function

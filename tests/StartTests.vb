@@ -8,7 +8,8 @@ Public Class StartTests
     Implements IDisposable
 
     Private App As Process
-    Private ReadOnly TempDir As String = Path.GetDirectoryName(WriteFile("temp", ""))
+    Private ReadOnly TempDir As String = NewDir()
+    Private ReadOnly PrinterLabel As String = "Výchozí tiskárna je " & New PrinterSettings().PrinterName & ". Tisk proběhne na ní, pokud není v konkrétní aplikaci nastaveno jinak."
 
     Private Sub Start(Optional ByVal mdtp As String = Nothing, Optional ByVal printer As Boolean = True)
         Dim exe As String = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "MDTP.exe")
@@ -86,7 +87,7 @@ Public Class StartTests
     <Fact>
     Public Sub MissingMdtp_LeavesTheWindowOpen()
         Start(Path.Combine(TempDir, "chybi.mdtp"))
-        WaitWindow("Výchozí tiskárna je " & New PrinterSettings().PrinterName & ". Tisk proběhne na ní, pokud není v konkrétní aplikaci nastaveno jinak.")
+        WaitWindow(PrinterLabel)
         Assert.Null(FindWindow("MDTP"))
         Assert.False(App.HasExited)
     End Sub
@@ -96,7 +97,7 @@ Public Class StartTests
     <InlineData(False)>
     Public Sub DefaultPrinter_IsNamedAndEnablesPrintAll(ByVal printer As Boolean)
         Start(MakeMdtp("a.txt"), printer)
-        WaitWindow(If(printer, "Výchozí tiskárna je " & New PrinterSettings().PrinterName & ". Tisk proběhne na ní, pokud není v konkrétní aplikaci nastaveno jinak.",
+        WaitWindow(If(printer, PrinterLabel,
                    "Nepodařilo se zjistit, jakou máte nastavenou výchozí tiskárnu. Změňte nastavení ve Windows a spusťte tisk znovu. Bez výchozí tiskárny nelze hromadně tisknout."))
         Click(WaitWindow("Tisknout vše"))
         Threading.Thread.Sleep(3000)
