@@ -27,8 +27,12 @@ Public Class StartTests
     End Function
 
     Private Function WaitWindow(ByVal text As String) As String
-        WaitFor(Function() FindWindow(text) IsNot Nothing, text)
-        Return FindWindow(text)
+        Dim window As String = Nothing
+        WaitFor(Function()
+                    window = FindWindow(text)
+                    Return window IsNot Nothing
+                End Function, text)
+        Return window
     End Function
 
     Private Sub Click(ByVal window As String)
