@@ -107,6 +107,7 @@ Public Class frmMain
         'alternativní výpis project jednotlivých souborů
         For Each el As System.Xml.XmlElement In xdoc.GetElementsByTagName("File")
             Dim tmpFile As New OneFile
+            Dim TempName As String = System.IO.Path.GetTempFileName()                 'Vytvoří prázdný soubor .tmp, z jehož jména odvodíme jméno kopie
             With tmpFile
                 .Content = Convert.FromBase64String(el.FirstChild.Value)              'Obsah souboru 
                 .ContentType = el.GetAttribute("ContentType")                         'Jaký typ soubor reprezentuje - používá se k vyhledání ikony
@@ -117,8 +118,9 @@ Public Class frmMain
                 .OriginalName = el.GetAttribute("OriginalName")                       'Jak se jmenuje jeho výchozí verze (pokud existuje)
                 .Version = el.GetAttribute("Version")                                 'Číslo verze
                 .VersionDescription = el.GetAttribute("VersionDescription")           'Popis verze
-                .TempFile = System.IO.Path.GetTempFileName().Replace(".tmp", "-tmp-MDTP-") & System.IO.Path.GetFileName(.Name)  'Jméno temporary souboru pro tisk
+                .TempFile = TempName.Replace(".tmp", "-tmp-MDTP-") & System.IO.Path.GetFileName(.Name)  'Jméno temporary souboru pro tisk
             End With
+            System.IO.File.Delete(TempName)                                           'Prázdný soubor .tmp už nepotřebujeme
             Dim li As New ListViewItem
             li.Text = "Dokument: " & tmpFile.Name & " ver: " & tmpFile.Version & " (" & tmpFile.CreateDate & ") " & tmpFile.VersionDescription
             li.Tag = tmpFile

@@ -75,7 +75,6 @@ Public Class FormTests
     Public Sub Dispose() Implements IDisposable.Dispose
         For Each doc As frmMain.OneFile In Documents()
             File.Delete(doc.TempFile)
-            File.Delete(doc.TempFile.Remove(doc.TempFile.LastIndexOf("-tmp-MDTP-")) & ".tmp")
         Next
         Form.Dispose()
         Directory.Delete(TestDir, True)
