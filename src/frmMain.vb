@@ -27,6 +27,9 @@ Public Class frmMain
         Public TempFile As String
     End Class
 
+    'Přípony spustitelných souborů a skriptů - takový dokument se neotevírá, aby nespustil cizí kód
+    Private ReadOnly Spustitelne() As String = {".exe", ".com", ".scr", ".pif", ".bat", ".cmd", ".vbs", ".vbe", ".js", ".jse", ".wsf", ".wsh", ".ps1", ".hta", ".msi", ".msp", ".cpl", ".msc", ".jar", ".lnk", ".url", ".reg", ".inf", ".application"}
+
     Private Sub frmMain_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Try
             Me.Show()                                                                           'Zobrazí Form
@@ -226,6 +229,7 @@ Public Class frmMain
                         str.Write([Of].Content, 0, [Of].Content.LongCount)
                         str.Close()
                     End If
+                    If Spustitelne.Contains(LCase(fi.Extension)) Then Throw New SecurityException("Dokument " & [Of].Name & " je spustitelný soubor, z bezpečnostních důvodů jej nelze otevřít.")
                     Dim ProStart As New System.Diagnostics.Process                                          'Nyní jej spustíme
                     ProStart.StartInfo.FileName = [Of].TempFile                                              'K tomu použijeme systémový proces
                     ProStart.Start()
@@ -233,7 +237,8 @@ Public Class frmMain
             End If
 
         Catch ex As Exception
-
+            lstFiles.Items.Add(ex.Message)
+            lstFiles.TopIndex = lstFiles.Items.Count - 1
         End Try
         Me.Enabled = True
         Me.Cursor = Cursors.Default
@@ -252,6 +257,7 @@ Public Class frmMain
                     str.Close()
                 End If
 
+                If Spustitelne.Contains(LCase(fi.Extension)) Then Throw New SecurityException("Dokument " & [Of].Name & " je spustitelný soubor, z bezpečnostních důvodů jej nelze otevřít.")
                 Dim ProStart As New System.Diagnostics.Process                                          'Nyní jej spustíme
                 ProStart.StartInfo.FileName = [Of].TempFile                                             'K tomu použijeme systémový proces
                 ProStart.Start()

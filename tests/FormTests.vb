@@ -55,22 +55,27 @@ Public Class FormTests
     End Sub
 
     <Fact>
-    Public Sub OpenAll_WritesEveryCopyAndListsEachFailure()
-        Load("a.txt", "b.txt")
+    Public Sub OpenAll_WritesEveryCopyAndListsEachFailureButRunsNoProgram()
+        Load("a.txt", "b.exe")
         Invoke("btnOpen_Click", Nothing, EventArgs.Empty)
-        AssertCopies("a.txt", "b.txt")
+        AssertCopies("a.txt", "b.exe")
         Assert.Equal(4, Lines.Length)
+        Assert.Equal(Refused("b.exe"), Lines(3))
     End Sub
 
     <Fact>
-    Public Sub DoubleClick_WritesTheSelectedDocumentAlone()
-        Load("a.txt", "b.txt")
+    Public Sub DoubleClick_WritesTheSelectedDocumentAloneButRunsNoProgram()
+        Load("a.txt", "b.exe")
         List.SelectedIndex = 1
         Invoke("lstFiles_DoubleClick", Nothing, EventArgs.Empty)
         Assert.False(File.Exists(Documents(0).TempFile))
-        Assert.Equal(Content("b.txt"), File.ReadAllBytes(Documents(1).TempFile))
-        Assert.Equal(2, Lines.Length)
+        Assert.Equal(Content("b.exe"), File.ReadAllBytes(Documents(1).TempFile))
+        Assert.Equal({Refused("b.exe")}, Lines.Skip(2))
     End Sub
+
+    Private Function Refused(ByVal name As String) As String
+        Return "Dokument " & name & " je spustitelný soubor, z bezpečnostních důvodů jej nelze otevřít."
+    End Function
 
     Public Sub Dispose() Implements IDisposable.Dispose
         For Each doc As frmMain.OneFile In Documents()
