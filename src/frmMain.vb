@@ -127,7 +127,7 @@ Public Class frmMain
             Dim li As New ListViewItem
             li.Text = "Dokument: " & tmpFile.Name & " ver: " & tmpFile.Version & " (" & tmpFile.CreateDate & ") " & tmpFile.VersionDescription
             li.Tag = tmpFile
-            Dim lii As Integer = lstFiles.Items.Add(li)
+            lstFiles.Items.Add(li)
             lstFiles.TopIndex = lstFiles.Items.Count - 1
         Next
 
@@ -194,8 +194,7 @@ Public Class frmMain
                     fi.Delete()
                 Catch ex As Exception
                     bError = True
-                    Dim tmpMsg As String = ex.Message
-                    Chyby.Add(tmpMsg)
+                    Chyby.Add(ex.Message)
                 End Try
             End If
         Next
@@ -265,8 +264,7 @@ Public Class frmMain
                 DoProgress()
 
             Catch ex As Exception
-                Dim tmpMsg As String = ex.Message
-                Chyby.Add(tmpMsg)
+                Chyby.Add(ex.Message)
             End Try
         Next
 
