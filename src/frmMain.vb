@@ -145,7 +145,7 @@ Public Class frmMain
                 Dim fi As New IO.FileInfo([Of].TempFile)
                 If fi.Exists = False Then                                           'Pokud soubor ještě nebyl vytvořen
                     Dim str As Stream = fi.OpenWrite                                'Tak jej vytvoříme
-                    str.Write([Of].Content, 0, [Of].Content.LongCount)
+                    str.Write([Of].Content, 0, [Of].Content.Length)
                     str.Close()
                 End If
 
@@ -225,7 +225,7 @@ Public Class frmMain
                     Dim fi As New IO.FileInfo([Of].TempFile)
                     If fi.Exists = False Then                                           'Pokud soubor ještě nebyl vytvořen
                         Dim str As Stream = fi.OpenWrite                                'Tak jej vytvoříme
-                        str.Write([Of].Content, 0, [Of].Content.LongCount)
+                        str.Write([Of].Content, 0, [Of].Content.Length)
                         str.Close()
                     End If
                     If Spustitelne.Contains(LCase(fi.Extension)) Then Throw New SecurityException("Dokument " & [Of].Name & " je spustitelný soubor, z bezpečnostních důvodů jej nelze otevřít.")
@@ -252,7 +252,7 @@ Public Class frmMain
                 Dim fi As New IO.FileInfo([Of].TempFile)
                 If fi.Exists = False Then                                           'Pokud soubor ještě nebyl vytvořen
                     Dim str As Stream = fi.OpenWrite                                'Tak jej vytvoříme
-                    str.Write([Of].Content, 0, [Of].Content.LongCount)
+                    str.Write([Of].Content, 0, [Of].Content.Length)
                     str.Close()
                 End If
 
